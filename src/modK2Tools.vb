@@ -22,7 +22,7 @@ Module modK2Tools
     Public Function CheckK2FileSize(ByVal file As String) As Boolean
         Dim iigfile As New IniFile.IniFile(Application.StartupPath & "\supportedfilesizes.ini")
         Dim list As New List(Of Integer)
-        For Each item As String In iigfile.GetSection("Filesizes")
+        For Each item As String In iigfile.Keys("Filesizes")
             ' Non-numeric values are skipped rather than failing the check.
             If IsNumeric(iigfile.GetKey("Filesizes", item)) Then list.Add(CInt(iigfile.GetKey("Filesizes", item)))
         Next
