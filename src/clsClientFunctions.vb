@@ -117,7 +117,7 @@ Public Class clsClientFunctions
     Public Sub AutomaticConnect()
 
         Dim servers As String
-        servers = "http://servers.example/servers/"
+        servers = My.Settings.ServerListUrl
         Dim type As String
         type = "jwserver"
         For a As Integer = 1 To 6

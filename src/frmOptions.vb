@@ -99,7 +99,7 @@ Public Class frmOptions
             End While
             If DoCancel = False Then
                 'Extract the TAR.GZ file, using tartool (internal process or console application)
-                Dim ptmp As Process = Process.Start(Application.StartupPath & "\tartool.exe", applicationdata & "\newlang.tar.gz " & applicationdata)
+                Dim ptmp As Process = Process.Start(Application.StartupPath & "\tartool.exe", """" & applicationdata & "\newlang.tar.gz"" """ & applicationdata & """")
                 'Wait for finish
                 While ptmp.HasExited = False And (DoCancel = False)
                     Application.DoEvents()

@@ -239,7 +239,7 @@ Public Class frmPerformConvert
         proc.StartInfo.RedirectStandardOutput = True
         proc.StartInfo.UseShellExecute = False
         proc.StartInfo.FileName = path
-        proc.StartInfo.Arguments = options & " """ & filename & ""
+        proc.StartInfo.Arguments = options & " """ & filename & """"
         proc.StartInfo.CreateNoWindow = True
 
         AddHandler proc.OutputDataReceived, AddressOf OutputDataReceivedMC
@@ -300,7 +300,7 @@ Public Class frmPerformConvert
         Dim dir As String = System.IO.Path.GetDirectoryName(file)
         Dim fn As String = System.IO.Path.GetFileNameWithoutExtension(file)
         Dim ext As String = System.IO.Path.GetExtension(file)
-        GetOutputname = dir & "\" & fn & "_Complete" & ext
+        GetOutputname = System.IO.Path.Combine(dir, fn & "_Complete" & ext)
     End Function
 
     Private Function GetPartNumbers(ByVal cores As Integer, ByVal file As String) As List(Of String)
@@ -678,13 +678,10 @@ Public Class frmPerformConvert
 
                     ConversionError = False
                     outname = ConvertedFiles(0)
-                    Dim dir As String = System.IO.Path.GetDirectoryName(bfilename)
-                    Dim fn As String = System.IO.Path.GetFileNameWithoutExtension(bfilename)
-                    Dim ext As String = System.IO.Path.GetExtension(bfilename)
                     ' The only output is renamed to "<name>_Complete<ext>" beside the source, the
                     ' same name the merge writes.
-                    System.IO.File.Move(outname, dir & "\" & fn & "_Complete" & ext)
-                    outname = dir & "\" & fn & "_Complete" & ext
+                    System.IO.File.Move(outname, GetOutputname(bfilename))
+                    outname = GetOutputname(bfilename)
                 End If
 
                 'Move the complete file to convert out if set
@@ -694,7 +691,7 @@ Public Class frmPerformConvert
                     Dim mvconv As Boolean = Me.Invoke(Function() frmOptions.cbMoveConv.Checked)
 
                     If mvconv AndAlso System.IO.File.Exists(outname) Then
-                        Dim mvpath As String = frmOptions.tbConvPath.Text
+                        Dim mvpath As String = Me.Invoke(Function() frmOptions.tbConvPath.Text)
                         Dim mvfnm As String = System.IO.Path.GetFileName(outname)
                         Dim mvconvpath As String = ConvertMovePath(mvpath, outname)
                         Try
@@ -723,7 +720,7 @@ Public Class frmPerformConvert
                     If mvdjvu Then
 
                         For Each s As String In ConvertedFiles
-                            Dim mvpathdjvu As String = frmOptions.tbConvPath.Text
+                            Dim mvpathdjvu As String = Me.Invoke(Function() frmOptions.tbConvPath.Text)
                             Dim mvfnmdjvu As String = System.IO.Path.GetFileName(s)
                             Dim mvconvpathdjvu As String = ConvertMovePath(mvpathdjvu, s)
                             Try

@@ -43,6 +43,15 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("http://servers.example/servers/")> _
+        Public ReadOnly Property ServerListUrl() As String
+            Get
+                Return CType(Me("ServerListUrl"), String)
+            End Get
+        End Property
     End Class
 End Namespace
 
