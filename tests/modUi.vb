@@ -67,13 +67,32 @@ Public Module modUi
         End Get
     End Property
 
-    ''' <summary>Starts the main window as the program does, and waits for its profile.</summary>
-    Public Sub StartMain()
-        OnUi(Sub()
-                 If Not Main.IsDisposed AndAlso Main.Visible Then Main.Close()
-                 Main.Show()
-             End Sub)
+    ''' <summary>Closes the main window if it is open, then starts it as the program does, and waits for
+    ''' its profile. The first start is prepared by default: no config.ini, no last.ini.</summary>
+    Public Sub StartMain(Optional ByVal prepare As Action = Nothing)
+        OnUi(Sub() If Main.Visible Then Main.Close())
+        If prepare Is Nothing Then prepare = Sub()
+                                                 IO.File.Delete(Startup("config.ini"))
+                                                 IO.File.Delete(Startup("last.ini"))
+                                             End Sub
+        prepare()
+        OnUi(Sub() Main.Show())
         Assert.True(WaitFor(Function() Main.CurrentProfile IsNot Nothing))
+    End Sub
+
+    ''' <summary>Drops files on the file list, as the user does.</summary>
+    Public Sub DropFiles(ByVal ParamArray files() As String)
+        OnUi(Sub()
+                 Dim data As New DataObject(DataFormats.FileDrop, files)
+                 Dim args As New DragEventArgs(data, 0, 0, 0, DragDropEffects.All, DragDropEffects.All)
+                 GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Main.ListView1, {args})
+             End Sub)
+    End Sub
+
+    ''' <summary>Opens a modal form through a menu item or button, and waits for it.</summary>
+    Public Sub Open(ByVal item As Func(Of Object), ByVal form As Func(Of Form))
+        Later(Sub() item().GetType.GetMethod("PerformClick").Invoke(item(), Nothing))
+        Assert.True(WaitFor(Function() form().Visible), "the form did not open")
     End Sub
 
     Public Function Startup(ByVal file As String) As String
