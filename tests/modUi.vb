@@ -38,27 +38,13 @@ Public Module modUi
         ui.BeginInvoke(a)
     End Sub
 
-    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 60) As Boolean
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30) As Boolean
         Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
         Do
             If OnUi(condition) Then Return True
             Thread.Sleep(100)
         Loop While DateTime.Now < until
         Return False
-    End Function
-
-    ''' <summary>Waits for a message box and answers it; returns its text.</summary>
-    Public Function Answer(ByVal result As DialogResult) As String
-        Dim box As Form = Nothing
-        Assert.True(WaitFor(Function()
-                                box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType.Name.Contains("MessageBox"))
-                                Return box IsNot Nothing
-                            End Function), "no message box")
-        Return OnUi(Function()
-                        Dim text As String = String.Join(" ", box.Controls.Cast(Of Control).Select(Function(c) c.Text)) & " " & box.Text
-                        box.DialogResult = result
-                        Return text
-                    End Function)
     End Function
 
     Public ReadOnly Property Main As frmMain

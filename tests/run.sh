@@ -13,4 +13,5 @@ rc=$?
 grep -vE '^\s+at |^(System\.|Finalization)' test.log
 # The plain closing line, from xunit's summary.
 grep -oE 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+' test.log | awk -F'[:,] ' '{ print $2 - $6 " passed, " $6 + $4 " failed" }'
+pkill -f jwserver.exe
 exit $rc
