@@ -56,7 +56,10 @@ Public Module modUi
     ''' <summary>Closes the main window if it is open, then starts it as the program does, and waits for
     ''' its profile. The first start is prepared by default: no config.ini, no last.ini.</summary>
     Public Sub StartMain(Optional ByVal prepare As Action = Nothing)
-        OnUi(Sub() If Main.Visible Then Main.Close())
+        OnUi(Sub()
+                 If Main.Visible Then Main.Close()
+                 Main.Dispose()
+             End Sub)
         If prepare Is Nothing Then prepare = Sub()
                                                  IO.File.Delete(Startup("config.ini"))
                                                  IO.File.Delete(Startup("last.ini"))
