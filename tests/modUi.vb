@@ -13,6 +13,7 @@ Public Module modUi
         Dim t As New Thread(Sub()
                                 ui = New Control
                                 ui.CreateControl()
+                                AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("UI EXCEPTION " & e.Exception.ToString)
                                 ready.Set()
                                 Application.Run()
                             End Sub)
@@ -45,6 +46,22 @@ Public Module modUi
             Thread.Sleep(100)
         Loop While DateTime.Now < until
         Return False
+    End Function
+
+    ''' <summary>Waits for a message box, answers it and returns its caption.</summary>
+    Public Function Answer(ByVal result As DialogResult) As String
+        Dim box As Form = Nothing
+        Assert.True(WaitFor(Function()
+                                box = Application.OpenForms.Cast(Of Form).ToList.FirstOrDefault(Function(f) f.GetType.Name = "MessageBoxForm")
+                                Return box IsNot Nothing
+                            End Function), "no message box")
+        ' A message box shown from a worker thread is answered on that thread.
+        Dim caption As String = CStr(box.Invoke(Function()
+                                                    box.DialogResult = result
+                                                    Return box.Text
+                                                End Function))
+        Assert.True(WaitFor(Function() Not Application.OpenForms.Cast(Of Form).Contains(box)))
+        Return caption
     End Function
 
     Public ReadOnly Property Main As frmMain
@@ -81,7 +98,7 @@ Public Module modUi
     ''' <summary>Opens a modal form through a menu item or button, and waits for it.</summary>
     Public Sub Open(ByVal item As Func(Of Object), ByVal form As Func(Of Form))
         Later(Sub() item().GetType.GetMethod("PerformClick").Invoke(item(), Nothing))
-        Assert.True(WaitFor(Function() form().Visible), "the form did not open")
+        Assert.True(WaitFor(Function() form().Visible), "the form did not open " & OnUi(Function() Main.Enabled & " " & Main.Visible & " " & CType(item(), ToolStripItem).Enabled & " " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & ":" & f.Visible & ":" & f.Enabled))))
     End Sub
 
     Public Function Startup(ByVal file As String) As String
