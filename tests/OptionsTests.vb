@@ -17,24 +17,29 @@ Public Class OptionsTests
         If Directory.Exists(tesseract) Then Directory.Delete(tesseract, True)
         OnUi(Sub()
                  options.TabControl1.SelectedTab = options.TabPage2
+                 options.tbTessPath.Text = "C:\Tesseract"
                  options.cbTessFiles.SelectedItem = "eng"
              End Sub)
         Later(Sub() options.btnDLTessFile.PerformClick())
         Assert.Equal("Online confirmation", Answer(DialogResult.Yes))
-        Assert.True(WaitFor(Function() options.tbTessPath.Text.EndsWith("tesseract-ocr")))
+        Dim installed As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Tesseract\tesseract-ocr"
+        Assert.True(WaitFor(Function() options.tbTessPath.Text = installed))
         OnUi(Sub()
                  Assert.Equal("Download and install", options.btnDLTessFile.Text)
                  Assert.True(options.TabControl1.Enabled)
-                 Assert.Equal(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Tesseract\tesseract-ocr", options.tbTessPath.Text)
                  options.btnCancel.PerformClick()
              End Sub)
         Assert.Equal(New FileInfo("/usr/share/tesseract-ocr/5/tessdata/eng.traineddata").Length, New FileInfo(Path.Combine(tesseract, "tesseract-ocr", "tessdata", "eng.traineddata")).Length)
     End Sub
 
     <Fact>
-    Public Sub ListsLanguagesSorted()
+    Public Sub ListsLanguagesSortedAndCopiesLink()
         OnUi(Sub()
                  Assert.Equal({"eng", "osd"}, options.cbTessFiles.Items.Cast(Of String).ToArray)
+                 options.TabControl1.SelectedTab = options.TabPage2
+                 options.cbTessFiles.SelectedItem = "osd"
+                 options.Button1.PerformClick()
+                 Assert.Equal("http://127.0.0.1:8380/tesseract/osd.tar.gz", Clipboard.GetText())
                  options.btnCancel.PerformClick()
              End Sub)
     End Sub

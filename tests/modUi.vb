@@ -98,7 +98,7 @@ Public Module modUi
     ''' <summary>Opens a modal form through a menu item or button, and waits for it.</summary>
     Public Sub Open(ByVal item As Func(Of Object), ByVal form As Func(Of Form))
         Later(Sub() item().GetType.GetMethod("PerformClick").Invoke(item(), Nothing))
-        Assert.True(WaitFor(Function() form().Visible), "the form did not open " & OnUi(Function() Main.Enabled & " " & Main.Visible & " " & CType(item(), ToolStripItem).Enabled & " " & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name & ":" & f.Visible & ":" & f.Enabled))))
+        Assert.True(WaitFor(Function() form().Visible), "the form did not open")
     End Sub
 
     Public Function Startup(ByVal file As String) As String

@@ -8,7 +8,7 @@ dotnet build -nologo -v q . >/dev/null
 cd bin/Debug/net48
 rm -f config.ini last.ini
 set +e
-xvfb-run -a mono xunit.console.exe k2pdfoptgui20.Tests.dll -noshadow -parallel none -verbose > test.log 2>&1
+timeout 1200 xvfb-run -a mono xunit.console.exe k2pdfoptgui20.Tests.dll -noshadow -parallel none -verbose > test.log 2>&1
 rc=$?
 grep -vE '^\s+at |^(System\.|Finalization)' test.log
 # The plain closing line, from xunit's summary.

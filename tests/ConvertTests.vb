@@ -1,0 +1,156 @@
+Imports System.IO
+Imports System.Text.RegularExpressions
+
+''' <summary>Convert > Begin Convert with Debian's k2pdfopt, on PDFs that the tests make.</summary>
+Public Class ConvertTests
+    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "k2convert")
+    Private ReadOnly options As frmOptions
+
+    Public Sub New()
+        If Directory.Exists(folder) Then Directory.Delete(folder, True)
+        Directory.CreateDirectory(folder)
+        StartMain()
+        options = OnUi(Function() k2pdfoptgui_2._0.My.MyProject.Forms.frmOptions)
+        OnUi(Sub()
+                 options.tbk2pdfpath.Text = "/usr/bin/k2pdfopt"
+                 options.tbConvPath.Text = ".\Converted"
+                 options.cbMoveConv.Checked = False
+                 options.cbDontMC.Checked = False
+                 options.numMaxCores.Value = 0
+                 options.cbSetTessAuto.Checked = False
+             End Sub)
+    End Sub
+
+    Private ReadOnly Property Convert As frmPerformConvert
+        Get
+            Return OnUi(Function() k2pdfoptgui_2._0.My.MyProject.Forms.frmPerformConvert)
+        End Get
+    End Property
+
+    Private Function MakePdf(ByVal name As String, ByVal pages As Integer) As String
+        Dim file As String = Path.Combine(folder, name)
+        Dim doc As New iTextSharp.text.Document()
+        iTextSharp.text.pdf.PdfWriter.GetInstance(doc, New FileStream(file, FileMode.Create))
+        doc.Open()
+        For page As Integer = 1 To pages
+            If page > 1 Then doc.NewPage()
+            For line As Integer = 1 To 25
+                doc.Add(New iTextSharp.text.Paragraph("Line " & line & " of page " & page & " has enough words to be reflowed for the reader."))
+            Next
+        Next
+        doc.Close()
+        Return file
+    End Function
+
+    Private Function Pages(ByVal file As String) As Integer
+        Return New iTextSharp.text.pdf.PdfReader(file).NumberOfPages
+    End Function
+
+    ''' <summary>Adds the files, begins the conversion and waits for its end; returns both logs.</summary>
+    Private Function Run(ByVal ParamArray files() As String) As String
+        DropFiles(files)
+        Open(Function() Main.BeginConvertToolStripMenuItem, Function() Convert)
+        Assert.True(WaitFor(Function() Convert.tbAllFiles.Text.Contains("Conversion process complete."), 180))
+        Return OnUi(Function() Convert.tbAllFiles.Text & vbCrLf & Convert.tbCurrentFile.Text)
+    End Function
+
+    Private Sub CloseConvert()
+        OnUi(Sub() Convert.Button1.PerformClick())
+        Assert.True(WaitFor(Function() Not Convert.Visible))
+    End Sub
+
+    ''' <summary>The pages k2pdfopt reported writing, by output file, from the copied output.</summary>
+    Private Function WrittenPages() As Dictionary(Of String, Integer)
+        Later(Sub() Convert.Button2.PerformClick())
+        Answer(DialogResult.OK)
+        Dim written As New Dictionary(Of String, Integer)
+        For Each m As Match In Regex.Matches(OnUi(Function() Clipboard.GetText()), "(\d+) pages written to (.+?) \(")
+            written(Path.GetFileName(m.Groups(2).Value)) = CInt(m.Groups(1).Value)
+        Next
+        Return written
+    End Function
+
+    <Fact>
+    Public Sub MultiCoreMergesPartsAndMovesThem()
+        OnUi(Sub() options.cbMoveConv.Checked = True)
+        Dim log As String = Run(MakePdf("a.pdf", 3), MakePdf("b.pdf", 4))
+        Assert.Contains("Used CPU Cores: " & Math.Min(Environment.ProcessorCount, 3), log)
+        Dim written = WrittenPages()
+        CloseConvert()
+        For Each name As String In {"a", "b"}
+            Dim parts = written.Where(Function(w) w.Key.StartsWith(name & "_Part_")).ToList
+            Assert.Equal(Math.Min(Environment.ProcessorCount, 3), parts.Count)
+            Assert.Equal(parts.Sum(Function(w) w.Value), Pages(Path.Combine(folder, "Converted", name & "_Complete.pdf")))
+        Next
+        Assert.Empty(Directory.GetFiles(folder, "*_Part_*"))
+        Assert.False(File.Exists(Path.Combine(folder, "a_Complete.pdf")))
+    End Sub
+
+    <Fact>
+    Public Sub SingleCoreRenamesOutputBesideSource()
+        OnUi(Sub()
+                 options.cbDontMC.Checked = True
+                 options.cbMoveConv.Checked = False
+             End Sub)
+        Dim log As String = Run(MakePdf("a.pdf", 3))
+        CloseConvert()
+        Assert.Contains("Used CPU Cores: 1", log)
+        Assert.True(Pages(Path.Combine(folder, "a_Complete.pdf")) > 0)
+        Assert.Empty(Directory.GetFiles(folder, "*_Part_*"))
+    End Sub
+
+    <Fact>
+    Public Sub LimitedCoresAndTesseractVariable()
+        OnUi(Sub()
+                 options.numMaxCores.Value = 1
+                 options.cbSetTessAuto.Checked = True
+                 options.tbTessPath.Text = Path.Combine(folder, "tesseract-ocr")
+             End Sub)
+        Dim log As String = Run(MakePdf("a.pdf", 3))
+        CloseConvert()
+        Assert.Contains("Used CPU Cores: 1", log)
+        Assert.Contains("Tessaract environment variable set.", log)
+        Assert.Equal(Path.Combine(folder, "tesseract-ocr"), Environment.GetEnvironmentVariable("TESSDATA_PREFIX"))
+        Assert.True(File.Exists(Path.Combine(folder, "a_Complete.pdf")))
+    End Sub
+
+    <Fact>
+    Public Sub CancelTerminateAndClose()
+        Dim big As String = MakePdf("big.pdf", 40)
+        DropFiles(big, MakePdf("next.pdf", 2))
+        Open(Function() Main.BeginConvertToolStripMenuItem, Function() Convert)
+        Assert.True(WaitFor(Function() Convert.tbCurrentFile.Text.Contains("Converted page")))
+        OnUi(Sub() Convert.Button1.PerformClick())
+        Assert.Equal("Terminate...", OnUi(Function() Convert.Button1.Text))
+        OnUi(Sub() Convert.Button1.PerformClick())
+        Assert.True(WaitFor(Function() Convert.tbAllFiles.Text.Contains("Conversion process complete.")))
+        Assert.DoesNotContain("next.pdf", OnUi(Function() Convert.tbAllFiles.Text))
+        Assert.Equal("Close", OnUi(Function() Convert.Button1.Text))
+        CloseConvert()
+    End Sub
+
+    <Fact>
+    Public Sub MissingConverterRunsNothing()
+        OnUi(Sub() options.tbk2pdfpath.Text = Path.Combine(folder, "k2pdfopt"))
+        DropFiles(MakePdf("a.pdf", 1))
+        Open(Function() Main.BeginConvertToolStripMenuItem, Function() Convert)
+        Assert.True(WaitFor(Function() Convert.tbAllFiles.Text.Contains("ERROR: k2pdfopt.exe could not be found.")))
+        Assert.DoesNotContain("Converting", OnUi(Function() Convert.tbAllFiles.Text))
+        CloseConvert()
+    End Sub
+
+    <Fact>
+    Public Sub UnknownConverterSizeWarnsAndGoesOn()
+        Dim copy As String = Path.Combine(folder, "k2pdfopt")
+        File.Copy("/usr/bin/k2pdfopt", copy)
+        Using f As New FileStream(copy, FileMode.Append)
+            f.WriteByte(0)
+        End Using
+        Process.Start("chmod", "+x " & copy).WaitForExit()
+        OnUi(Sub() options.tbk2pdfpath.Text = copy)
+        Dim log As String = Run(MakePdf("a.pdf", 2))
+        CloseConvert()
+        Assert.Contains("WARNING: k2pdfopt.exe file size mismatch.", log)
+        Assert.True(File.Exists(Path.Combine(folder, "a_Complete.pdf")))
+    End Sub
+End Class
