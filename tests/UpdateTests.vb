@@ -30,7 +30,7 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub CheckShowsVersionsAndOffersNewer()
+    Public Sub CheckOffersNewerAndInstallsMainProgramThroughUpdater()
         CheckForUpdates()
         OnUi(Sub()
                  Assert.Equal("2.0.0.0", Update.lblMainCurrVer.Text)
@@ -40,7 +40,12 @@ Public Class UpdateTests
                  Assert.True(Update.dlDefault.Enabled)
                  Assert.Contains("New program" & vbCrLf & "version", Update.tbMainMsg.Text)
              End Sub)
-        CloseUpdate()
+        Later(Sub() Update.btnDlMain.PerformClick())
+        Answer(DialogResult.Yes)
+        Assert.Equal("Update confirmation", Answer(DialogResult.Yes))
+        Assert.True(WaitFor(Function() Not Main.Visible))
+        Assert.True(WaitFor(Function() File.Exists(Startup(Marker)) AndAlso Not File.Exists(Startup("update.tar.gz"))))
+        File.Delete(Startup(Marker))
     End Sub
 
     <Fact>
@@ -74,17 +79,6 @@ Public Class UpdateTests
             CloseUpdate()
             File.WriteAllBytes(Startup("default.ini"), original)
         End Try
-    End Sub
-
-    <Fact>
-    Public Sub InstallsMainProgramThroughUpdaterAndCloses()
-        CheckForUpdates()
-        Later(Sub() Update.btnDlMain.PerformClick())
-        Answer(DialogResult.Yes)
-        Assert.Equal("Update confirmation", Answer(DialogResult.Yes))
-        Assert.True(WaitFor(Function() Not Main.Visible))
-        Assert.True(WaitFor(Function() File.Exists(Startup(Marker)) AndAlso Not File.Exists(Startup("update.tar.gz"))))
-        File.Delete(Startup(Marker))
     End Sub
 
     <Fact>
