@@ -591,7 +591,7 @@ Public Class frmMain
 
         If upcmd Or upmain Then
             tx &= vbNewLine & "Open update dialog?"
-            If MessageBox.Show(tx, "Update(s) available!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.Yes Then Me.Invoke(New MethodInvoker(Sub() frmUpdate.ShowDialog()))
+            If MessageBox.Show(tx, "Update(s) available!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = System.Windows.Forms.DialogResult.Yes Then Me.Invoke(New MethodInvoker(Sub() ShowUpdateDialog()))
         End If
     End Sub
 

@@ -299,8 +299,8 @@ Public Class frmPerformConvert
     Private Function GetOutputname(ByVal file As String) As String
         Dim dir As String = System.IO.Path.GetDirectoryName(file)
         Dim fn As String = System.IO.Path.GetFileNameWithoutExtension(file)
-        Dim ext As String = System.IO.Path.GetExtension(file)
-        GetOutputname = System.IO.Path.Combine(dir, fn & "_Complete" & ext)
+        ' k2pdfopt writes PDF, for a DJVU source too.
+        GetOutputname = System.IO.Path.Combine(dir, fn & "_Complete.pdf")
     End Function
 
     Private Function GetPartNumbers(ByVal cores As Integer, ByVal file As String) As List(Of String)
@@ -678,8 +678,9 @@ Public Class frmPerformConvert
 
                     ConversionError = False
                     outname = ConvertedFiles(0)
-                    ' The only output is renamed to "<name>_Complete<ext>" beside the source, the
-                    ' same name the merge writes.
+                    ' The only output is renamed to "<name>_Complete.pdf" beside the source, the
+                    ' same name the merge writes. An existing file of that name is deleted first.
+                    If System.IO.File.Exists(GetOutputname(bfilename)) Then System.IO.File.Delete(GetOutputname(bfilename))
                     System.IO.File.Move(outname, GetOutputname(bfilename))
                     outname = GetOutputname(bfilename)
                 End If
@@ -734,14 +735,6 @@ Public Class frmPerformConvert
                         Next
 
 
-                    End If
-
-                    'Delete the single part pdfs if set
-
-                    If Not skipclean Then
-                        For i = 0 To ConvertedFiles.Count - 1
-                            If System.IO.File.Exists(ConvertedFiles(i)) Then System.IO.File.Delete(ConvertedFiles(i))
-                        Next
                     End If
 
                 Else

@@ -16,6 +16,7 @@ Public Class ConvertTests
                  options.tbConvPath.Text = ".\Converted"
                  options.cbMoveConv.Checked = False
                  options.cbDontMC.Checked = False
+                 options.cbPDFOnly.Checked = False
                  options.numMaxCores.Value = 0
                  options.cbSetTessAuto.Checked = False
              End Sub)
@@ -39,6 +40,21 @@ Public Class ConvertTests
             Next
         Next
         doc.Close()
+        Return file
+    End Function
+
+    ''' <summary>A DJVU of the given pages, made with Debian's tools from a PDF's pages.</summary>
+    Private Function MakeDjvu(ByVal pages As Integer) As String
+        Dim work As String = Directory.CreateDirectory(Path.Combine(folder, "pages")).FullName
+        Dim pdf As String = MakePdf(Path.Combine("pages", "doc.pdf"), pages)
+        Process.Start("gs", "-q -sDEVICE=pbmraw -r150 -o """ & work & "/p%d.pbm"" """ & pdf & """").WaitForExit()
+        Dim djvus As String = ""
+        For page As Integer = 1 To pages
+            Process.Start("cjb2", """" & work & "/p" & page & ".pbm"" """ & work & "/p" & page & ".djvu""").WaitForExit()
+            djvus &= " """ & work & "/p" & page & ".djvu"""
+        Next
+        Dim file As String = Path.Combine(folder, "doc.djvu")
+        Process.Start("djvm", "-c """ & file & """" & djvus).WaitForExit()
         Return file
     End Function
 
@@ -92,11 +108,55 @@ Public Class ConvertTests
                  options.cbDontMC.Checked = True
                  options.cbMoveConv.Checked = False
              End Sub)
-        Dim log As String = Run(MakePdf("a.pdf", 3))
+        Dim pdf As String = MakePdf("a.pdf", 3)
+        Dim log As String = Run(pdf)
         CloseConvert()
         Assert.Contains("Used CPU Cores: 1", log)
+        ' Converted again over its own <name>_Complete.pdf.
+        Assert.Contains("Conversion process complete.", Run(pdf))
+        CloseConvert()
         Assert.True(Pages(Path.Combine(folder, "a_Complete.pdf")) > 0)
         Assert.Empty(Directory.GetFiles(folder, "*_Part_*"))
+    End Sub
+
+    <Fact>
+    Public Sub DjvuPartsAreMovedNotMerged()
+        OnUi(Sub()
+                 options.tbk2pdfpath.Text = Startup("k2pdfopt.exe")
+                 options.cbMoveConv.Checked = True
+             End Sub)
+        Dim log As String = Run(MakeDjvu(3))
+        Dim cores As Integer = Math.Min(Environment.ProcessorCount, 3)
+        Assert.Contains("Used CPU Cores: " & cores, log)
+        Dim written = WrittenPages().Where(Function(w) w.Key.StartsWith("doc_Part_")).ToList
+        CloseConvert()
+        Assert.Equal(cores, written.Count)
+        For Each w In written
+            Assert.Equal(w.Value, Pages(Path.Combine(folder, "Converted", w.Key)))
+        Next
+        Assert.Empty(Directory.GetFiles(folder, "doc_*"))
+        Assert.Empty(Directory.GetFiles(folder, "*_Complete*", SearchOption.AllDirectories))
+    End Sub
+
+    <Fact>
+    Public Sub DjvuPartsStayWithoutMove()
+        OnUi(Sub() options.tbk2pdfpath.Text = Startup("k2pdfopt.exe"))
+        Run(MakeDjvu(3))
+        CloseConvert()
+        Assert.Equal(Math.Min(Environment.ProcessorCount, 3), Directory.GetFiles(folder, "doc_Part_*.pdf").Length)
+        Assert.False(Directory.Exists(Path.Combine(folder, "Converted")))
+    End Sub
+
+    <Fact>
+    Public Sub DjvuWithPdfOnlyTakesSingleCore()
+        OnUi(Sub()
+                 options.tbk2pdfpath.Text = Startup("k2pdfopt.exe")
+                 options.cbPDFOnly.Checked = True
+             End Sub)
+        Dim log As String = Run(MakeDjvu(3))
+        CloseConvert()
+        Assert.Contains("Used CPU Cores: 1", log)
+        Assert.True(Pages(Path.Combine(folder, "doc_Complete.pdf")) > 0)
     End Sub
 
     <Fact>

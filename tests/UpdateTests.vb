@@ -40,6 +40,11 @@ Public Class UpdateTests
                  Assert.True(Update.dlDefault.Enabled)
                  Assert.Contains("New program" & vbCrLf & "version", Update.tbMainMsg.Text)
              End Sub)
+        InstallMainProgram()
+    End Sub
+
+    ''' <summary>Install update of the main program: the updater unpacks the archive and the program closes.</summary>
+    Private Sub InstallMainProgram()
         Later(Sub() Update.btnDlMain.PerformClick())
         Answer(DialogResult.Yes)
         Assert.Equal("Update confirmation", Answer(DialogResult.Yes))
@@ -82,13 +87,13 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
-    Public Sub CheckOnStartOffersTheDialog()
+    Public Sub CheckOnStartOffersTheDialogThatInstalls()
         StartMain(Sub() File.WriteAllText(Startup("config.ini"), "[Options]" & vbCrLf & "AutoUpdate=True" & vbCrLf))
         Assert.Equal("Update(s) available!", Answer(DialogResult.Yes))
         Assert.True(WaitFor(Function() Update.Visible))
         WaitForCheck()
         Assert.Equal("2.0.1.0", OnUi(Function() Update.lblMainRemVer.Text))
-        CloseUpdate()
+        InstallMainProgram()
         OnUi(Sub() k2pdfoptgui_2._0.My.MyProject.Forms.frmOptions.cbAutoupdate.Checked = False)
     End Sub
 
