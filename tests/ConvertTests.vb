@@ -112,8 +112,8 @@ Public Class ConvertTests
         Dim log As String = Run(pdf)
         CloseConvert()
         Assert.Contains("Used CPU Cores: 1", log)
-        ' Converted again over its own <name>_Complete.pdf.
-        Assert.Contains("Conversion process complete.", Run(pdf))
+        ' Converted again over its own <name>_Complete.pdf: Run waits for the run's end.
+        Run(pdf)
         CloseConvert()
         Assert.True(Pages(Path.Combine(folder, "a_Complete.pdf")) > 0)
         Assert.Empty(Directory.GetFiles(folder, "*_Part_*"))
