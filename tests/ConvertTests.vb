@@ -108,13 +108,11 @@ Public Class ConvertTests
                  options.cbDontMC.Checked = True
                  options.cbMoveConv.Checked = False
              End Sub)
-        Dim pdf As String = MakePdf("a.pdf", 3)
-        Dim log As String = Run(pdf)
+        ' An earlier run's <name>_Complete.pdf is replaced.
+        File.WriteAllText(Path.Combine(folder, "a_Complete.pdf"), "earlier run")
+        Dim log As String = Run(MakePdf("a.pdf", 3))
         CloseConvert()
         Assert.Contains("Used CPU Cores: 1", log)
-        ' Converted again over its own <name>_Complete.pdf: Run waits for the run's end.
-        Run(pdf)
-        CloseConvert()
         Assert.True(Pages(Path.Combine(folder, "a_Complete.pdf")) > 0)
         Assert.Empty(Directory.GetFiles(folder, "*_Part_*"))
     End Sub

@@ -32,7 +32,7 @@ Module modK2pdfopt
         End Try
     End Function
 
-    ''' <summary>Runs a program on this one's own output, each argument quoted, and gives its exit code.</summary>
+    ''' <summary>Runs a program that writes to this one's output, each argument quoted, and gives its exit code.</summary>
     Private Function Run(ByVal program As String, ByVal args() As String) As Integer
         ' setpriv ends the program when this one is killed, as the program's Terminate... does.
         Dim p As Process = Process.Start(New ProcessStartInfo("setpriv", "--pdeathsig KILL " & program & " " & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False})
