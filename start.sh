@@ -10,7 +10,7 @@ for p in src stubs/jwserver stubs/k2pdfopt stubs/k2updater stubs/tartool; do dot
 app=src/bin/Debug/net48
 cp stubs/k2pdfopt/bin/Debug/net48/k2pdfopt.exe stubs/k2updater/bin/Debug/net48/k2updater.exe stubs/tartool/bin/Debug/net48/tartool.exe "$app"/
 cp -n stubs/k2updater/bin/Debug/net48/*.dll "$app"/
-sed -i 's#http://servers.example/servers/#http://127.0.0.1:8380/servers/#' "$app/k2pdfoptgui20.exe.config"
+sed -i 's#https://servers.example/servers/#http://127.0.0.1:8380/servers/#' "$app/k2pdfoptgui20.exe.config"
 [ -f "$app/config.ini" ] || printf '[Options]\nk2path=%s\n' "$PWD/$app/k2pdfopt.exe" > "$app/config.ini"
 
 # What the server offers: the program as built as the update, and Tesseract's language data.

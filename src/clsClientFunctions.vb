@@ -65,9 +65,11 @@ Public Class clsClientFunctions
         Do
             Dim timedone As TimeSpan = Now - starttime
             read = stream.Read(buffer, 0, buffer.Length)
-            everything = Encoding.Default.GetString(buffer, 0, read)
-            File.AppendAllText(outputfile, everything, System.Text.Encoding.Default)
-            got = got + everything.Length
+            ' The file takes the bytes as they come: decoding them as text would change binary data.
+            Using fs As New FileStream(outputfile, FileMode.Append)
+                fs.Write(buffer, 0, read)
+            End Using
+            got = got + read
             percentagedone = got / length * 100
             endnow = True
 
@@ -107,7 +109,8 @@ Public Class clsClientFunctions
     End Property
 
     Public Sub Disconnect()
-        If (IsConnected) Then
+        ' Closed also when the other side has dropped the connection.
+        If Not IsNothing(Client) Then
             Client.Close()
             _IsConnected = False
         End If
@@ -157,6 +160,7 @@ Public Class clsClientFunctions
             tcp.EndConnect(a)
             result = True
         Catch
+            tcp.Close()
             result = False
         Finally
             wait.Close()
@@ -169,6 +173,7 @@ Public Class clsClientFunctions
     End Sub
 
     Public Sub Connect(ByVal ip As String, ByVal port As Integer, ByVal identifier As String)
+        Disconnect()
         Client = New System.Net.Sockets.TcpClient
         Client.ReceiveTimeout = 5000
         Client.SendTimeout = 5000

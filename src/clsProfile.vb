@@ -187,7 +187,7 @@ Public Class clsProfile
         m.Filename = path
         Dim vers() As String = Split(ini.GetKey("Description", "Version"), ".")
         Dim vermat() As Integer = New Integer() {0, 0, 0, 0}
-        For a As Integer = 0 To vers.Count - 1
+        For a As Integer = 0 To Math.Min(vers.Count, vermat.Count) - 1
             If IsNumeric(vers(a)) Then vermat(a) = CInt(vers(a))
         Next
         m.Version = New Tuple(Of Integer, Integer, Integer, Integer)(vermat(0), vermat(1), vermat(2), vermat(3))

@@ -63,11 +63,12 @@ Public Class frmMain
         ' Without commands, the old tabs and controls stay as they were.
         If IsNothing(profile.Commands) Then Exit Sub
 
-        'dispose all controls
-        For Each Tabpage As TabPage In tcCommands.TabPages
-            For Each ctrl As Control In Tabpage.Controls
+        'dispose all controls (from copies of the collections, as a disposed control leaves them)
+        For Each Tabpage As TabPage In tcCommands.TabPages.Cast(Of TabPage).ToList
+            For Each ctrl As Control In Tabpage.Controls.Cast(Of Control).ToList
                 ctrl.Dispose()
             Next
+            Tabpage.Dispose()
         Next
 
         'Set command line box and additional options
@@ -293,12 +294,15 @@ Public Class frmMain
         ListView1.Items.Clear()
         ' New image lists are made on every refresh, and icons are keyed by extension. Each
         ' extension's icon is therefore extracted once per refresh, not once per file.
+        If Not IsNothing(ListView1.SmallImageList) Then ListView1.SmallImageList.Dispose()
+        If Not IsNothing(ListView1.LargeImageList) Then ListView1.LargeImageList.Dispose()
         ListView1.SmallImageList = New ImageList
         ListView1.LargeImageList = New ImageList
 
         For i As Integer = 0 To CurrentFileList.Count - 1
             Dim ext As String = Replace(Path.GetExtension(CurrentFileList(i)), ".", "")
-            If ListView1.SmallImageList.Images.ContainsKey(ext) = False Then
+            ' A file gone from the disk has no icon to extract.
+            If ListView1.SmallImageList.Images.ContainsKey(ext) = False AndAlso File.Exists(CurrentFileList(i)) Then
                 Dim ico As Icon = Icon.ExtractAssociatedIcon(CurrentFileList(i))
                 Dim img As New Bitmap(ico.Width, ico.Height)
                 Dim gfx As Graphics = Graphics.FromImage(img)
@@ -308,6 +312,7 @@ Public Class frmMain
                 img.MakeTransparent(Color.Black)
                 ListView1.SmallImageList.Images.Add(ext, img)
                 ListView1.LargeImageList.Images.Add(ext, img)
+                ico.Dispose()
             End If
             ListView1.Items.Add(Path.GetFileName(CurrentFileList(i)), ext)
         Next

@@ -65,9 +65,13 @@ Public Class frmOptions
         'Dismiss all other controls
         For Each c As Control In Me.Controls
             ' Me.Controls holds only the form's direct children: the tab control, OK and Cancel.
+            ' The tab control stays enabled, as the button that cancels sits in it.
+            c.Enabled = c Is TabControl1
+        Next
+        For Each c As Control In GroupBox2.Controls
             c.Enabled = False
         Next
-        btnDLTessFile.Text = "Working..."
+        btnDLTessFile.Text = "Cancel"
         btnDLTessFile.Enabled = True
 
         ''Get the Tesseract languages.ini - Structure [Language]::[Download_url]
@@ -90,14 +94,16 @@ Public Class frmOptions
                 End Try
             End If
             ' The target folder must exist before this call, hence the CreateDirectory above.
-            wc.DownloadFileAsync(New Uri(url), applicationdata & "\newlang.tar.gz")
+            Dim dl As Task = wc.DownloadFileTaskAsync(New Uri(url), applicationdata & "\newlang.tar.gz")
             ' Application.DoEvents keeps the dialog pumping messages while this handler waits, so
             ' clicks can be processed and set DoCancel; without it the window would freeze until
             ' the download ends.
-            While wc.IsBusy And (DoCancel = False)
+            While Not dl.IsCompleted And (DoCancel = False)
                 Application.DoEvents()
             End While
-            If DoCancel = False Then
+            If dl.IsFaulted Then
+                MessageBox.Show("Could not download the language file." & vbNewLine & vbNewLine & dl.Exception.InnerException.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ElseIf DoCancel = False Then
                 'Extract the TAR.GZ file, using tartool (internal process or console application)
                 Dim ptmp As Process = Process.Start(Application.StartupPath & "\tartool.exe", """" & applicationdata & "\newlang.tar.gz"" """ & applicationdata & """")
                 'Wait for finish
@@ -114,14 +120,20 @@ Public Class frmOptions
                 End If
                 'Set the path to Tesseract
                 If Not DoCancel Then tbTessPath.Text = applicationdata & "\tesseract-ocr"
+            Else
+                wc.CancelAsync()
             End If
+            wc.Dispose()
 
         End If
-        ' Reached on success, cancel or an unknown language alike, so the controls are always
-        ' restored.
+        ' Reached on success, failure, cancel or an unknown language alike, so the controls are
+        ' always restored.
         btnDLTessFile.Text = "Download and install"
 
         For Each c As Control In Me.Controls
+            c.Enabled = True
+        Next
+        For Each c As Control In GroupBox2.Controls
             c.Enabled = True
         Next
 

@@ -275,8 +275,8 @@ Public Class frmPerformConvert
     End Function
 
     ''' <summary>
-    ''' VB "/" gives a Double, and assigning it to Integer rounds to even. So 10 pages on 4 cores
-    ''' gives 2, and the ranges are "1-2", "3-4", "5-6", "7-", with the last core taking 4 pages.
+    ''' VB "\" divides without remainder, so no range starts past the last page. 10 pages on 4
+    ''' cores gives 2, and the ranges are "1-2", "3-4", "5-6", "7-", with the last core taking 4 pages.
     ''' </summary>
     Public Function GetPageRanges(ByVal cores As Integer, ByVal totalpages As Integer) As List(Of String)
         'Returns a list like
@@ -285,7 +285,7 @@ Public Class frmPerformConvert
         '26-50
         '51-75
         '76-100
-        Dim totalpp As Integer = totalpages / cores
+        Dim totalpp As Integer = totalpages \ cores
         Dim pgrng As New List(Of String)
         For i = 1 To cores - 1
             pgrng.Add(Str((i - 1) * totalpp + 1) & "-" & i * totalpp)
@@ -394,7 +394,7 @@ Public Class frmPerformConvert
             If totalpages < cores Then cores = totalpages
 
 
-            ReDim procs(cores - 1)
+            ReDim Preserve procs(cores - 1)
             Dim pagerange As List(Of String) = GetPageRanges(procs.Count, totalpages)
             For i = 0 To procs.Count - 1
                 ' The three-digit part number keeps output names sortable for the merge step.
@@ -403,7 +403,7 @@ Public Class frmPerformConvert
         Else
 
             cores = 1
-            ReDim procs(cores - 1)
+            ReDim Preserve procs(cores - 1)
             ' With one process the user's full option string is used, including any -p or -o it
             ' contains.
             optsMC = Me.Invoke(Function() frmMain.CurrentProfile.OptionString)
@@ -483,7 +483,9 @@ Public Class frmPerformConvert
                 ' The file name is the text between "written to" and the last "(" in the line,
                 ' trimmed.
                 Dim filename As String = Trim(Mid(s, posofwr, lastindex - posofwr + 1))
-                ConvertedFiles.Add(filename)
+                SyncLock ConvertedFiles
+                    ConvertedFiles.Add(filename)
+                End SyncLock
                 AddTextFile(TimeStamp() & "Thread " & Me.GetProcNumber(sender) & ": Process done.")
             ElseIf s.Contains("SOURCE PAGE") Then
                 Dim datapos As Integer = InStr(s, "of", CompareMethod.Binary)
@@ -571,6 +573,7 @@ Public Class frmPerformConvert
             For pdfIndex As Integer = 0 To fileNames.Length - 1
                 ' open input Pdf document
                 Dim inputPdf = New iTextSharp.text.pdf.PdfReader(fileNames(pdfIndex))
+                decpdfs.Add(inputPdf)
                 inputPdf.ConsolidateNamedDestinations()
                 ' get the number of pages in the Pdf
                 Dim iPDFPages As Integer = inputPdf.NumberOfPages
@@ -606,6 +609,9 @@ Public Class frmPerformConvert
             Next
 
             If outputDoc IsNot Nothing Then outputDoc.Close()
+            For Each inputPdf As iTextSharp.text.pdf.PdfReader In decpdfs
+                inputPdf.Close()
+            Next
         Catch
             ConversionError = True
         End Try
@@ -621,12 +627,12 @@ Public Class frmPerformConvert
 
     Private Sub ExitedMC(sender As Object, e As System.EventArgs)
 
-        ProcsExited += 1
+        Dim exited As Integer = Threading.Interlocked.Increment(ProcsExited)
 
         ' Runs on a worker thread once per k2pdfopt exit, not on the UI thread. Only the exit that
         ' brings the count up to procs.Count does the merge, move and cleanup for the current
         ' file.
-        If ProcsExited >= procs.Count Then
+        If exited >= procs.Count Then
             'All parts of the file have been treated
             Dim currtime As Date = DateTime.Now
             Dim elaptime As TimeSpan = DateTime.Now - currtime

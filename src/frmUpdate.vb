@@ -158,6 +158,7 @@ Public Class frmUpdate
         svc.AutomaticConnect()
         If svc.IsConnected = False Then
             Dim alert As DialogResult = MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End If
         Dim res As Boolean = True
         Dim t2 As Task(Of Boolean) = New Task(Of Boolean)(Function() As Boolean
@@ -176,7 +177,7 @@ Public Class frmUpdate
             res = False
         End Try
         If IsNothing(t2) = False Then
-            If t2.Result AndAlso res <> False Then
+            If Not t2.IsFaulted AndAlso t2.Result AndAlso res <> False Then
                 IO.File.Delete(Application.StartupPath & "\default.ini")
                 IO.File.Move(Application.StartupPath & "\defaultnew.tmp", Application.StartupPath & "\default.ini")
                 lblDefVer.Text = VerToString(GetCurrentDefaultVersion())
@@ -201,6 +202,7 @@ Public Class frmUpdate
         svc.AutomaticConnect()
         If svc.IsConnected = False Then
             Dim alert As DialogResult = MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End If
         Dim res As Boolean = True
         Dim t2 As Task(Of Boolean) = New Task(Of Boolean)(Function() As Boolean
@@ -218,9 +220,10 @@ Public Class frmUpdate
             res = False
         End Try
         If IsNothing(t2) = False Then
-            If t2.Result AndAlso res <> False Then
+            If Not t2.IsFaulted AndAlso t2.Result AndAlso res <> False Then
                 If MessageBox.Show("k2pdfopt GUI will be closed to install the update." & vbCrLf & vbCrLf & "WARNING: Your configuration will be reset to default!" & vbCrLf & "Your custom profiles will not be changed." & vbCrLf & vbCrLf & "Proceed?", "Update confirmation", MessageBoxButtons.YesNo, MessageBoxIcon.Warning) = Windows.Forms.DialogResult.No Then
                     IO.File.Delete(Application.StartupPath & "\update.tar.gz")
+                    svc.Disconnect()
                     Return
                 End If
                 svc.Disconnect()
@@ -229,11 +232,11 @@ Public Class frmUpdate
                 Me.Close()
             Else
                 svc.Disconnect()
-                lblDefVer.Text = "Update failed."
+                lblMainCurrVer.Text = "Update failed."
             End If
         Else
             svc.Disconnect()
-            lblDefVer.Text = "Update failed."
+            lblMainCurrVer.Text = "Update failed."
         End If
     End Sub
 

@@ -17,8 +17,12 @@ Module modTools
             minlen = str1.Length
         End If
 
-        ' An empty string counts as equal to anything, so sortlist never swaps it.
-        If minlen = 0 Then Return 0
+        ' An empty string is a prefix of the other, so it comes first.
+        If minlen = 0 Then
+            If str2.Length > str1.Length Then Return 1
+            If str2.Length < str1.Length Then Return 2
+            Return 0
+        End If
 
         'Länge des kürzeren iterieren und vergleichen
         Dim ict As Integer = -1
@@ -39,7 +43,7 @@ Module modTools
         End If
 
         'Hier werden SogarNebenZahlenBerücksichtigt
-        If Asc(str1.Chars(ict)) > Asc(str2.Chars(ict)) Then
+        If AscW(str1.Chars(ict)) > AscW(str2.Chars(ict)) Then
             Return 2
         Else : Return 1
         End If

@@ -103,6 +103,11 @@ Public Class ConvertTests
     End Sub
 
     <Fact>
+    Public Sub PageRangesStayWithinTheDocument()
+        Assert.Equal({" 1-1", " 2-2", " 3-3", " 4-4", " 5-5", " 6-"}, Convert.GetPageRanges(6, 9).ToArray)
+    End Sub
+
+    <Fact>
     Public Sub SingleCoreRenamesOutputBesideSource()
         OnUi(Sub()
                  options.cbDontMC.Checked = True

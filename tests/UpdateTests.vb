@@ -98,6 +98,26 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
+    Public Sub InstallsStopAtAServerGoneAfterTheCheck()
+        CheckForUpdates()
+        StopServer()
+        Try
+            For Each install As Func(Of Button) In {Function() Update.dlDefault, Function() Update.btnDlMain}
+                Later(Sub() install().PerformClick())
+                Answer(DialogResult.Yes)
+                Assert.Equal("Update failed.", Answer(DialogResult.OK))
+            Next
+            OnUi(Sub()
+                     Assert.Equal("2.0.0.0", Update.lblDefVer.Text)
+                     Assert.Equal("2.0.0.0", Update.lblMainCurrVer.Text)
+                 End Sub)
+        Finally
+            CloseUpdate()
+            StartServer()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub StoppedServerFailsAndTheProgramGoesOn()
         StopServer()
         Try

@@ -100,7 +100,7 @@ Namespace IniFile
         End Function
 
         Private Sub LoadFile(ByVal f As String)
-            Dim r As StreamReader
+            Dim r As StreamReader = Nothing
             Dim s, secname As String
             Dim temp As Dictionary(Of String, String)
             Dim keyval() As String
@@ -128,19 +128,23 @@ Namespace IniFile
                         End If
                     Loop Until Left(s, 1) = "[" Or r.EndOfStream
                     If Not IsNothing(temp) Then
-                        ' A header seen again merges its keys into the existing section.
+                        ' A header seen again merges its keys into the existing section, where
+                        ' the first occurrence of a key wins too.
                         If Not secs.ContainsKey(secname) Then
                             Me.secs.Add(secname, temp)
                         Else
                             For Each kv In temp
-                                secs(secname).Add(kv.Key, kv.Value)
+                                If Not secs(secname).ContainsKey(kv.Key) Then secs(secname).Add(kv.Key, kv.Value)
                             Next
                         End If
                     End If
                 Loop Until r.EndOfStream
                 r.Close()
                 r = Nothing
-            Catch : End Try
+            Catch
+            Finally
+                If Not IsNothing(r) Then r.Close()
+            End Try
         End Sub
 
         Public Sub SetKey(ByVal Section As String, ByVal Key As String, ByVal Value As String)

@@ -46,7 +46,7 @@ Namespace My
 
         <Global.System.Configuration.ApplicationScopedSettingAttribute(), _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
-         Global.System.Configuration.DefaultSettingValueAttribute("http://servers.example/servers/")> _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://servers.example/servers/")> _
         Public ReadOnly Property ServerListUrl() As String
             Get
                 Return CType(Me("ServerListUrl"), String)
