@@ -59,7 +59,7 @@ Public Class clsClientFunctions
         Dim buffer(1024) As Byte
         Dim starttime As DateTime = DateTime.Now()
         Dim got As Integer = 0
-        File.WriteAllText(outputfile, "", System.Text.Encoding.Default)
+        File.WriteAllBytes(outputfile, New Byte() {})
         percentagedone = 0
         Dim endnow As Boolean = False
         Do
