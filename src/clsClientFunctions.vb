@@ -55,7 +55,6 @@ Public Class clsClientFunctions
 
     Private Sub writefile(ByVal outputfile As String, ByVal stream As NetworkStream, ByVal length As Integer, ByRef percentagedone As Double)
         Dim read As Integer
-        Dim everything As String = ""
         Dim buffer(1024) As Byte
         Dim starttime As DateTime = DateTime.Now()
         Dim got As Integer = 0

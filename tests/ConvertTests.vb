@@ -70,6 +70,12 @@ Public Class ConvertTests
         Return OnUi(Function() Convert.tbAllFiles.Text & vbCrLf & Convert.tbCurrentFile.Text)
     End Function
 
+    ''' <summary>Converts a DJVU of three pages through the stand-in k2pdfopt.exe, which reads DJVU.</summary>
+    Private Function RunDjvu() As String
+        OnUi(Sub() options.tbk2pdfpath.Text = Startup("k2pdfopt.exe"))
+        Return Run(MakeDjvu(3))
+    End Function
+
     Private Sub CloseConvert()
         OnUi(Sub() Convert.Button1.PerformClick())
         Assert.True(WaitFor(Function() Not Convert.Visible))
@@ -124,11 +130,8 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub DjvuPartsAreMovedNotMerged()
-        OnUi(Sub()
-                 options.tbk2pdfpath.Text = Startup("k2pdfopt.exe")
-                 options.cbMoveConv.Checked = True
-             End Sub)
-        Dim log As String = Run(MakeDjvu(3))
+        OnUi(Sub() options.cbMoveConv.Checked = True)
+        Dim log As String = RunDjvu()
         Dim cores As Integer = Math.Min(Environment.ProcessorCount, 3)
         Assert.Contains("Used CPU Cores: " & cores, log)
         Dim written = WrittenPages().Where(Function(w) w.Key.StartsWith("doc_Part_")).ToList
@@ -143,8 +146,7 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub DjvuPartsStayWithoutMove()
-        OnUi(Sub() options.tbk2pdfpath.Text = Startup("k2pdfopt.exe"))
-        Run(MakeDjvu(3))
+        RunDjvu()
         CloseConvert()
         Assert.Equal(Math.Min(Environment.ProcessorCount, 3), Directory.GetFiles(folder, "doc_Part_*.pdf").Length)
         Assert.False(Directory.Exists(Path.Combine(folder, "Converted")))
@@ -152,11 +154,8 @@ Public Class ConvertTests
 
     <Fact>
     Public Sub DjvuWithPdfOnlyTakesSingleCore()
-        OnUi(Sub()
-                 options.tbk2pdfpath.Text = Startup("k2pdfopt.exe")
-                 options.cbPDFOnly.Checked = True
-             End Sub)
-        Dim log As String = Run(MakeDjvu(3))
+        OnUi(Sub() options.cbPDFOnly.Checked = True)
+        Dim log As String = RunDjvu()
         CloseConvert()
         Assert.Contains("Used CPU Cores: 1", log)
         Assert.True(Pages(Path.Combine(folder, "doc_Complete.pdf")) > 0)
