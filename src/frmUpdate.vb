@@ -14,7 +14,6 @@ Public Class frmUpdate
     End Function
 
     Private Function CompareNewer(ByVal vercomparewith As Tuple(Of Integer, Integer, Integer, Integer), ByVal newver As Tuple(Of Integer, Integer, Integer, Integer)) As Boolean
-        CompareNewer = False
         If newver.Item1 < vercomparewith.Item1 Then Return False
         If newver.Item1 > vercomparewith.Item1 Then Return True
         If newver.Item2 < vercomparewith.Item2 Then Return False
@@ -96,7 +95,6 @@ Public Class frmUpdate
         lblMainRemVer.Text = "Checking..."
         Dim t As New System.Threading.Thread(AddressOf CheckUps)
         t.Start()
-        Return
     End Sub
 
     Private Function VerToString(ByVal ver As Tuple(Of Integer, Integer, Integer, Integer)) As String
@@ -125,12 +123,9 @@ Public Class frmUpdate
         mainsucc = False
         defsucc = False
         CheckForUpdates(False)
-        Return
     End Sub
 
     Public Sub CheckForUpdatesSilent(ByRef MainReturn As Boolean, ByRef DefReturn As Boolean, ByRef MainNewVer As String, ByRef DefNewVer As String)
-        Dim res2 As Boolean = False
-        Dim res3 As Boolean = False
         Dim svc As New clsClientFunctions
         svc.AutomaticConnect()
         If svc.IsConnected = False Then
@@ -139,14 +134,13 @@ Public Class frmUpdate
             Return
         End If
 
-        Dim foobar1 As String = ""
-        Dim foobar2 As String = ""
-        res2 = svc.GetVersion("k2pdfoptgui", MainNewVer, foobar1, foobar2)
-        res3 = svc.GetVersion("k2pdfoptguidefault", DefNewVer, foobar1, foobar2)
+        Dim url As String = ""
+        Dim notes As String = ""
+        svc.GetVersion("k2pdfoptgui", MainNewVer, url, notes)
+        svc.GetVersion("k2pdfoptguidefault", DefNewVer, url, notes)
         svc.Disconnect()
         MainReturn = CompareNewer(GetCurrentVersion(), StringToVer(MainNewVer))
         DefReturn = CompareNewer(GetCurrentDefaultVersion(), StringToVer(DefNewVer))
-        Return
     End Sub
 
     Private Sub UpdateDefault()
@@ -157,7 +151,7 @@ Public Class frmUpdate
         Dim svc As New clsClientFunctions
         svc.AutomaticConnect()
         If svc.IsConnected = False Then
-            Dim alert As DialogResult = MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
         Dim res As Boolean = True
@@ -192,7 +186,6 @@ Public Class frmUpdate
             lblDefVer.Text = "Update failed."
             svc.Disconnect()
         End If
-        Return
     End Sub
 
     Private Sub UpdateMain()
@@ -201,7 +194,7 @@ Public Class frmUpdate
         Dim svc As New clsClientFunctions
         svc.AutomaticConnect()
         If svc.IsConnected = False Then
-            Dim alert As DialogResult = MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Could not connect to update server." & vbCrLf & "Please try again later.", "Update failed.", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End If
         Dim res As Boolean = True
@@ -242,22 +235,18 @@ Public Class frmUpdate
 
     Private Sub btnDoUpdate_Click(sender As System.Object, e As System.EventArgs) Handles btnDoUpdate.Click
         CheckForUpdates(False)
-        Return
     End Sub
 
     Private Sub btnDlMain_Click(sender As System.Object, e As System.EventArgs) Handles btnDlMain.Click
         UpdateMain()
-        Return
     End Sub
 
     Private Sub btnClose_Click(sender As System.Object, e As System.EventArgs) Handles btnClose.Click
         Me.Close()
-        Return
     End Sub
 
     Private Sub dlDefault_Click(sender As System.Object, e As System.EventArgs) Handles dlDefault.Click
         UpdateDefault()
-        Return
     End Sub
 
 End Class
