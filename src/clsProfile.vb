@@ -73,13 +73,13 @@ Public Class clsProfile
         T.SetKey("Description", "Version", Version.Item1.ToString & "." & Version.Item2.ToString & "." & Version.Item3.ToString & "." & Version.Item4.ToString)
         T.SetKey("GeneralOptions", "AdditionalOptions", AdditionalOptions)
         T.SetKey("GeneralOptions", "ValueGap", ValueGap.ToString)
-        Dim Index, ComboxboxIndex, NumBoxIndex, TextboxIndex As Integer
+        Dim Index, ComboBoxIndex, NumBoxIndex, TextboxIndex As Integer
         For Index = 0 To Commands.Count - 1
             ' Counters restart for each command, so every section numbers its keys from
             ' TextBox1, NumBox1 and ComboBox1.
             TextboxIndex = 1
             NumBoxIndex = 1
-            ComboxboxIndex = 1
+            ComboBoxIndex = 1
             ' The command name becomes the section name. Two commands with the same name share
             ' one section, and the later one's keys overwrite the earlier ones.
             T.SetKey(Commands(Index).Name, "Caption", Commands(Index).Caption)
@@ -114,8 +114,8 @@ Public Class clsProfile
                         For ItemIndex As Integer = 0 To mm.Items.Count - 1
                             value &= ";" & mm.Items(ItemIndex) & ";" & mm.Interpretations(ItemIndex)
                         Next
-                        T.SetKey(Commands(Index).Name, "ComboBox" & ComboxboxIndex.ToString, value)
-                        ComboxboxIndex += 1
+                        T.SetKey(Commands(Index).Name, "ComboBox" & ComboBoxIndex.ToString, value)
+                        ComboBoxIndex += 1
                 End Select
             Next
         Next

@@ -51,7 +51,7 @@ Public Class frmMain
         Next
     End Sub
 
-    Private Sub SetKram(ByRef t As Control, ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal name As String)
+    Private Sub PlaceControl(ByRef t As Control, ByVal left As Integer, ByVal top As Integer, ByVal width As Integer, ByVal name As String)
         t.Name = name
         t.Width = width
         t.Left = left
@@ -103,7 +103,7 @@ Public Class frmMain
                             Dim con As New TextBox
                             ' The 2 px lift lines the value control up with the checkbox on the
                             ' same row.
-                            Me.SetKram(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
+                            Me.PlaceControl(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
                             con.Text = v.InitialValue
                             Left = Left + v.Width + 5 'auto-increasing left property
                             ToolTip1.SetToolTip(con, Replace(curr.Tooltip, "<br>", vbNewLine))
@@ -118,7 +118,7 @@ Public Class frmMain
                         Try
                             Dim v As clsValueNumBox = curr.Values(i)
                             Dim con As New NumericUpDown
-                            Me.SetKram(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
+                            Me.PlaceControl(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
                             con.Minimum = v.Minimum
                             con.Maximum = v.Maximum
                             ' NumericUpDown throws when Value is outside Minimum..Maximum, so the
@@ -140,7 +140,7 @@ Public Class frmMain
                         Try
                             Dim v As clsValueComboxBox = curr.Values(i)
                             Dim con As New ComboBox
-                            Me.SetKram(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
+                            Me.PlaceControl(con, Left, control.Top - 2, v.Width, curr.Name & "_v_" & i.ToString)
                             ' DropDownList allows only listed items, so SelectedIndex always maps
                             ' straight to InitialIndex.
                             con.DropDownStyle = ComboBoxStyle.DropDownList 'Make it uneditable
@@ -289,8 +289,8 @@ Public Class frmMain
         AutoArrange()
     End Sub
 
-    'Manages and reloads the treeview
-    Private Sub UpdateTreeView()
+    'Manages and reloads the file list view
+    Private Sub UpdateListView()
         ListView1.Items.Clear()
         ' New image lists are made on every refresh, and icons are keyed by extension. Each
         ' extension's icon is therefore extracted once per refresh, not once per file.
@@ -323,13 +323,13 @@ Public Class frmMain
         Dim newlist As New List(Of String)
         For i As Integer = 0 To CurrentFileList.Count - 1
             ' This relies on the ListView items being in the same order as CurrentFileList, which
-            ' UpdateTreeView keeps by rebuilding the items from the list.
+            ' UpdateListView keeps by rebuilding the items from the list.
             If Me.ListView1.SelectedIndices.Contains(i) = False Then
                 newlist.Add(CurrentFileList(i))
             End If
         Next
         CurrentFileList = newlist
-        UpdateTreeView()
+        UpdateListView()
     End Sub
 
     Private Sub AddFiles(ByVal newfiles As List(Of String))
@@ -340,7 +340,7 @@ Public Class frmMain
                 CurrentFileList.Add(newfile)
             End If
         Next
-        UpdateTreeView()
+        UpdateListView()
     End Sub
 
     Private Sub SelectNewFiles()
@@ -443,8 +443,6 @@ Public Class frmMain
     End Sub
 
     Private Sub SaveProfileAsToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveProfileAsToolStripMenuItem.Click
-        Dim sf As New SaveFileDialog
-        sf.Filter = "INI Files|*.ini"
         If frmSaveProfileAs.ShowDialog(CurrentProfile) = Windows.Forms.DialogResult.Cancel Then Exit Sub
         ' A save-as to default.ini, or with an empty filename, saves nothing. The dialog's name
         ' text only becomes "Default_mod" when the name is "Default".

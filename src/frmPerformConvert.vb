@@ -320,15 +320,15 @@ Public Class frmPerformConvert
         Return pns
     End Function
 
-    Private Function GetNumberFromNumber(ByVal n As Integer, ByVal stellen As Integer) As String
+    Private Function GetPaddedNumber(ByVal n As Integer, ByVal digits As Integer) As String
         'Convert Integer to String with fixed digits and 0 as filler element
-        'f.ex. 1 with 3 stellen to "001" instead of "1"
-        GetNumberFromNumber = ""
-        ' A number with more digits than stellen is returned unchanged, without padding.
-        For i = 1 To stellen - n.ToString.Length
-            GetNumberFromNumber = GetNumberFromNumber & "0"
+        'f.ex. 1 with 3 digits to "001" instead of "1"
+        GetPaddedNumber = ""
+        ' A number longer than the given digit count is returned unchanged, without padding.
+        For i = 1 To digits - n.ToString.Length
+            GetPaddedNumber = GetPaddedNumber & "0"
         Next
-        GetNumberFromNumber = GetNumberFromNumber & n.ToString
+        GetPaddedNumber = GetPaddedNumber & n.ToString
     End Function
 
     Public Function CountDJVUPages(ByVal file As String) As Integer
@@ -398,7 +398,7 @@ Public Class frmPerformConvert
             Dim pagerange As List(Of String) = GetPageRanges(procs.Count, totalpages)
             For i = 0 To procs.Count - 1
                 ' The three-digit part number keeps output names sortable for the merge step.
-                UpdateProcMC(procs(i), frmOptions.tbk2pdfpath.Text, optsMC & " -p " & pagerange(i) & " -o %s_Part_" & GetNumberFromNumber(i + 1, 3), currfile)
+                UpdateProcMC(procs(i), frmOptions.tbk2pdfpath.Text, optsMC & " -p " & pagerange(i) & " -o %s_Part_" & GetPaddedNumber(i + 1, 3), currfile)
             Next
         Else
 
@@ -408,7 +408,7 @@ Public Class frmPerformConvert
             ' contains.
             optsMC = Me.Invoke(Function() frmMain.CurrentProfile.OptionString)
             For i = 0 To procs.Count - 1
-                UpdateProcMC(procs(i), frmOptions.tbk2pdfpath.Text, optsMC & " -o %s_Part_" & GetNumberFromNumber(i + 1, 3), currfile)
+                UpdateProcMC(procs(i), frmOptions.tbk2pdfpath.Text, optsMC & " -o %s_Part_" & GetPaddedNumber(i + 1, 3), currfile)
             Next
 
         End If
@@ -463,9 +463,8 @@ Public Class frmPerformConvert
         ' Returns the 1-based position of the sending process in procs, or -1 when it is not
         ' there.
         Dim procnr As Integer = Me.GetProcNumber(sender)
-        Dim outp As String = e.Data
 
-        K2StringBuilders(procnr - 1).AppendLine(outp)
+        K2StringBuilders(procnr - 1).AppendLine(e.Data)
 
         Dim irows() As String = Split(e.Data, vbNewLine)
         For Each s As String In irows
@@ -517,8 +516,7 @@ Public Class frmPerformConvert
                     ' Each process reports pages of its own range. The file bar shows the average
                     ' over all processes, e.g. 50 and 100 give 75. A line that does not parse is
                     ' ignored by the empty Catch.
-                    Dim procpercentage As Double = CInt(revpage) / CInt(totalpages) * 100
-                    procpercentages(procnr - 1) = procpercentage
+                    procpercentages(procnr - 1) = CInt(revpage) / CInt(totalpages) * 100
 
                     Dim aprpercentage As Double = procpercentages.Sum / procpercentages.Count
 

@@ -20,11 +20,11 @@ Module modK2Tools
     ''' in the Filesizes section, the result is always False.
     ''' </summary>
     Public Function CheckK2FileSize(ByVal file As String) As Boolean
-        Dim iigfile As New IniFile.IniFile(Application.StartupPath & "\supportedfilesizes.ini")
+        Dim sizeini As New IniFile.IniFile(Application.StartupPath & "\supportedfilesizes.ini")
         Dim list As New List(Of Integer)
-        For Each item As String In iigfile.Keys("Filesizes")
+        For Each item As String In sizeini.Keys("Filesizes")
             ' Non-numeric values are skipped rather than failing the check.
-            If IsNumeric(iigfile.GetKey("Filesizes", item)) Then list.Add(CInt(iigfile.GetKey("Filesizes", item)))
+            If IsNumeric(sizeini.GetKey("Filesizes", item)) Then list.Add(CInt(sizeini.GetKey("Filesizes", item)))
         Next
         Dim info As IO.FileInfo = FileIO.FileSystem.GetFileInfo(file)
         For i = 0 To list.Count - 1

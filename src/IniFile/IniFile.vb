@@ -95,8 +95,7 @@ Namespace IniFile
         Private Function ReadKey(ByVal s As String) As String()
             ' The limit of 2 keeps any later "=" in the value: "a=b=c" gives {"a", "b=c"}. Only
             ' lines containing "=" are passed in, so two parts always come back.
-            Dim temp() As String = Split(s, "=", 2)
-            Return temp
+            Return Split(s, "=", 2)
         End Function
 
         Private Sub LoadFile(ByVal f As String)
