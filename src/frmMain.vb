@@ -529,7 +529,7 @@ Public Class frmMain
         End If
     End Sub
 
-    Public Sub SetTessaractVariable(ByVal path As String)
+    Public Sub SetTesseractVariable(ByVal path As String)
         ' Environment.SetEnvironmentVariable sets the variable for this process only. Processes
         ' started from here afterwards inherit it.
         Environment.SetEnvironmentVariable("TESSDATA_PREFIX", path)

@@ -173,7 +173,7 @@ Public Class frmPerformConvert
         If frmOptions.cbSetTessAuto.Checked Then
             Dim success As Boolean = True
             Try
-                frmMain.SetTessaractVariable(frmOptions.tbTessPath.Text)
+                frmMain.SetTesseractVariable(frmOptions.tbTessPath.Text)
             Catch ex As Exception
                 AddTextAll(TimeStamp() & "Could not set Tessaract environment variable.")
                 success = False
