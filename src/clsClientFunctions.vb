@@ -153,7 +153,6 @@ Public Class clsClientFunctions
         Dim wait As System.Threading.WaitHandle = a.AsyncWaitHandle
         Try
             If Not a.AsyncWaitHandle.WaitOne(TimeSpan.FromMilliseconds(timeout), False) Then
-                tcp.Close()
                 Throw New TimeoutException()
             End If
             tcp.EndConnect(a)

@@ -138,8 +138,6 @@ Namespace IniFile
                         End If
                     End If
                 Loop Until r.EndOfStream
-                r.Close()
-                r = Nothing
             Catch
             Finally
                 If Not IsNothing(r) Then r.Close()
